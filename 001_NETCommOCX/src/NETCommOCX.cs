@@ -331,6 +331,30 @@ namespace NETCommOCX {
 
     //
     // Summary:
+    //     Event interface of the COM component. The runtime creates the event provider it names.
+    [
+    ComEventInterface(typeof(__NETComm), typeof(__NETComm_EventProvider)),
+    ComVisible(false)
+    ]
+    public interface __NETComm_Event
+    {
+        event __NETComm_OnCommEventHandler OnComm;
+    }
+
+    //
+    // Summary:
+    //     Coclass interface of the COM component, the type that programs use.
+    [
+    ComImport,
+    Guid("75DC9C13-9279-4302-B4CF-9AECABB17300"),
+    CoClass(typeof(NETCommClass))
+    ]
+    public interface NETComm : _NETComm, __NETComm_Event
+    {
+    }
+
+    //
+    // Summary:
     //     Coclass of the COM component. 
     [
     ComImport,
@@ -341,6 +365,9 @@ namespace NETCommOCX {
     ]
     public class NETCommClass : _NETComm, NETComm, __NETComm_Event
     {
+
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void _VtblGap7_482();
 
         [MethodImpl(MethodImplOptions.InternalCall),
         DispId(0x6803000B)]
