@@ -137,8 +137,8 @@ namespace NETCommOCX {
                 try
                 {
                     // Count is taken before any removal. A value of 1 therefore means the entry
-                    // removed below was the only one.
-                    int tempInt = m_aEventSinkHelpers.Count;
+                    // removed below was the only one. With no list (nothing attached) it is 0.
+                    int tempInt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                     int i = 0;
                     if (0 < tempInt)
                     {

@@ -50,12 +50,14 @@ namespace NETCommOCX.Tests
             NETComm control = port;
             int a = 0, b = 0;
             __NETComm_OnCommEventHandler handlerA = () => a++, handlerB = () => b++;
+            control.OnComm -= handlerA;
             control.OnComm += handlerA;
             control.OnComm += handlerA;
             control.OnComm -= handlerB;
             control.OnComm -= handlerA;
             port.RaiseOnComm();
             Assert.Equal(1, a);
+            control.OnComm -= handlerA;
             control.OnComm -= handlerA;
             port.RaiseOnComm();
             Assert.Equal(1, a);
