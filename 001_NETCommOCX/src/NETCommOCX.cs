@@ -65,30 +65,12 @@ namespace NETCommOCX {
         private void Init()
         {
             System.Runtime.InteropServices.UCOMIConnectionPoint tempConnectionPoint = null;
-            Guid tempGuid = new System.Guid(new byte[]
-                {
-                    0xd4,
-                    0x1b,
-                    0x50,
-                    0xe6,
-                    0x07,
-                    0xdd,
-                    0xba,
-                    0x47,
-                    0x98,
-                    0x94,
-                    0xe4,
-                    0x84,
-                    0x0a,
-                    0xed,
-                    0x68,
-                    0xf2
-                });
+            Guid tempGuid = typeof(__NETComm).GUID;
 
-            // The interface ID comes from the byte array above. If FindConnectionPoint fails it
+            // The interface ID is __NETComm's. If FindConnectionPoint fails it
             // throws, so m_ConnectionPoint stays null and the next add calls Init again.
             m_ConnectionPointContainer.FindConnectionPoint(ref tempGuid, out tempConnectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)tempConnectionPoint;
+            m_ConnectionPoint = tempConnectionPoint;
             // The list is created fresh on every Init, which happens again after the last handler
             // is removed.
             m_aEventSinkHelpers = new ArrayList();
