@@ -98,11 +98,9 @@ namespace NETCommOCX {
                     }
                     __NETComm_SinkHelper tempSinkHelper = new __NETComm_SinkHelper();
 
-                    int tempInt = 0;
                     // If Advise throws, the helper never reaches the list, so remove never tries
                     // to Unadvise a cookie that was not issued.
-                    m_ConnectionPoint.Advise(tempSinkHelper, out tempInt);
-                    tempSinkHelper.m_dwCookie = tempInt;
+                    m_ConnectionPoint.Advise(tempSinkHelper, out tempSinkHelper.m_dwCookie);
                     // The delegate is stored only after Advise. A callback arriving in between
                     // finds it null and is dropped.
                     tempSinkHelper.m_OnCommDelegate = value;
@@ -120,9 +118,9 @@ namespace NETCommOCX {
                 {
                     // Count is taken before any removal. A value of 1 therefore means the entry
                     // removed below was the only one. With no list (nothing attached) it is 0.
-                    int tempInt = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
+                    int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                     int i = 0;
-                    if (0 < tempInt)
+                    if (0 < count)
                     {
                         do
                         {
@@ -139,7 +137,7 @@ namespace NETCommOCX {
 
                                     // After the last sink is unadvised, both fields are cleared so
                                     // the next add starts over with Init.
-                                    if (tempInt <= 1)
+                                    if (count <= 1)
                                     {
                                         m_ConnectionPoint = null;
                                         m_aEventSinkHelpers = null;
@@ -149,7 +147,7 @@ namespace NETCommOCX {
                             }
                             i++;
                         }
-                        while (i < tempInt);
+                        while (i < count);
                     }
                 }
                 finally
