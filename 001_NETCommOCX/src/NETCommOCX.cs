@@ -45,9 +45,7 @@ namespace NETCommOCX {
             if (m_OnCommDelegate != null)
             {
                 m_OnCommDelegate.Invoke();
-                return;
             }
-
         }
     }
 
@@ -235,7 +233,7 @@ namespace NETCommOCX {
 
     //
     // Summary:
-    //     Dispinterface for held by COM component. Used for handling events. 
+    //     Dispinterface of the COM component, through which it raises its events.
     [
     ComImport,
     Guid("E6501BD4-DD07-47BA-9894-E4840AED68F2"),
